@@ -2,7 +2,7 @@ Imports System.Data.OleDb
 Imports System.Web
 
 
-Partial Class manage_voters
+Partial Public Class manage_voters
     Inherits System.Web.UI.Page
     Implements System.Web.SessionState.IRequiresSessionState
 #Region " Web Form Designer Generated Code "

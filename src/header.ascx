@@ -1,0 +1,2 @@
+<%@ Control Language="VB" Inherits="header" %>
+<h1>Voting</h1>

@@ -1,0 +1,2 @@
+<%@ Control Language="VB" Inherits="header_html" %>
+<head><title>Voters</title></head>

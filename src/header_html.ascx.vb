@@ -1,0 +1,3 @@
+Public Class header_html
+    Inherits System.Web.UI.UserControl
+End Class
