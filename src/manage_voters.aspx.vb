@@ -73,6 +73,7 @@ Partial Public Class manage_voters
             db_fill_table(dt_list, query(1))
 
         Catch ex As Exception
+            mesg_out = ex.Message
         End Try
     End Sub
 
@@ -123,7 +124,8 @@ Partial Public Class manage_voters
 
             Return tmp_int
 
-        Catch ex As Exception
+        Finally
+            closeconn()
         End Try
 
     End Function
@@ -176,7 +178,7 @@ Partial Public Class manage_voters
             Exit Sub
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub

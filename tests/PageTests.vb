@@ -1,6 +1,5 @@
 Imports Xunit
 
-' Against the site that tests/run serves from $SITE
 Public Class PageTests
     Shared ReadOnly Site As String = Environment.GetEnvironmentVariable("SITE")
     Shared ReadOnly Web As New Net.Http.HttpClient With {.BaseAddress = New Uri("http://127.0.0.1:8080/")}
@@ -44,6 +43,10 @@ Public Class PageTests
         Assert.Contains("Record deleted successfully.", html)
         Assert.DoesNotContain(">Eve<", html)
         Assert.Contains(">Fay<", html)
+        Sql("ALTER TABLE voter_master RENAME TO v")
+        Dim failed = {Page("?action=delete&voter_id=32"), Page("")}
+        Sql("ALTER TABLE v RENAME TO voter_master")
+        Assert.All(failed, Sub(text) Assert.Contains("no such table", text))
     End Sub
 
     <Theory>
