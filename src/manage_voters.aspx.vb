@@ -22,7 +22,6 @@ Partial Public Class manage_voters
 
 #End Region
 
-    '                         YOUR VARIABLE DECLARATION HERE
     Protected mesg_out As String = ""
     Protected dt_list As New DataTable
     Protected dr1 As DataRow
@@ -36,7 +35,6 @@ Partial Public Class manage_voters
 
 
     Protected Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        '                         YOUR CODE HERE
 
         'Put user code to initialize the page here
         Try
