@@ -31,7 +31,7 @@ Partial Public Class manage_voters
     Private dr As OleDbDataReader
     Private da As OleDbDataAdapter
     Private tmp_int As Integer
-    Private cs As String
+    Private cs As String = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" + Server.MapPath("voting.mdb") + ";"
 
 
     Protected Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -77,13 +77,11 @@ Partial Public Class manage_voters
 
     Public Sub New()
 
-        Me.cs = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" + Server.MapPath("voting.mdb") + ";"
         initialise()
     End Sub
 
     Public Sub New(ByVal connstring As String)
 
-        Me.cs = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" + Server.MapPath("voting.mdb") + ";"
         Me.cs = connstring
         initialise()
     End Sub
